@@ -163,7 +163,7 @@ Public Class eTest_Continuous_Sampling
                 End If
 
                 ' サンプリングカウントが設定値以上のとき、ファイルを保存する
-                If SampCount >= NumSample Then
+                If SampCount >= NumSample / m_Channels Then
                     ' Gives "_0000", "_0001", ...; numbering restarts at 0 on every start, and
                     ' FileMode.Create overwrites files of the same name.
                     Dim Num As String = Format(FileNum, "_0000")
