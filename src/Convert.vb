@@ -113,7 +113,13 @@ Public Class Convert
         FileStreamBin = New IO.FileStream(m_BinaryPath, IO.FileMode.Open, IO.FileAccess.Read)
         ' False overwrites an existing file, and Encoding.Default writes in the system ANSI code
         ' page.
-        FileStreamCSV = New IO.StreamWriter(m_CSVPath, False, System.Text.Encoding.Default)
+        Try
+            FileStreamCSV = New IO.StreamWriter(m_CSVPath, False, System.Text.Encoding.Default)
+        Catch ex As Exception
+            FileStreamBin.Close()
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "エラー")
+            Exit Sub
+        End Try
 
         With FileStreamBin
             Try
@@ -213,6 +219,7 @@ Public Class Convert
 
             Catch ex As Exception
 
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, "エラー")
                 Exit Sub
 
             Finally

@@ -47,8 +47,11 @@ Public Class JobTests
                                Queue.Dequeue()(Modal)
                            End Sub
         T.Start()
-        CType(Button, Button).PerformClick()
-        T.Dispose()
+        Try
+            CType(Button, Button).PerformClick()
+        Finally
+            T.Dispose()
+        End Try
         Assert.Empty(Queue)
     End Sub
 
@@ -244,12 +247,22 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Convert_AsksForMissingFiles()
+    Public Sub Convert_ReportsMissingOrLockedFiles()
         Dim Dlg = OpenConverter()
+        Dim BinPath = WriteBinary(1, 1)
+        Dim CsvPath = Path.Combine(m_Dir, "out.csv")
         ClickWith(Find(Dlg, "ButtonConvert"), AddressOf AnswerMessage)
-        ClickWith(Find(Dlg, "ButtonBinary"), ChooseFile(WriteBinary(1, 1)))
+        ClickWith(Find(Dlg, "ButtonBinary"), ChooseFile(BinPath))
         ClickWith(Find(Dlg, "ButtonConvert"), AddressOf AnswerMessage)
         Assert.Equal({"バイナリファイルを指定してください", "CSVファイルを指定してください"}, m_Messages)
+
+        ' 開けないCSVファイルはメッセージで知らせ、バイナリファイルは閉じる
+        ClickWith(Find(Dlg, "ButtonCSV"), ChooseFile(CsvPath))
+        Using Lock As New FileStream(CsvPath, FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+            ClickWith(Find(Dlg, "ButtonConvert"), AddressOf AnswerMessage)
+        End Using
+        Assert.Equal(3, m_Messages.Count)
+        File.Open(BinPath, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
     End Sub
 
     <Fact>
