@@ -28,8 +28,6 @@ Public Class eTest_Continuous_Sampling
 #Region "初期化処理"
     Private Sub ButtonInit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonInit.Click
         Dim RetCode As Integer
-        Dim m_MemSamples As Single
-        Dim m_MemCaps As Integer
         ' Do ... Loop While False runs once; Exit Do skips the remaining steps after the first
         ' failure.
         Do
