@@ -166,7 +166,7 @@ Public Class eTest_Continuous_Sampling
                     ' FileMode.Create overwrites files of the same name.
                     Dim Num As String = Format(FileNum, "_0000")
                     Dim FileName As String = m_FilePath + "\" + m_FileName + Num + ".bin"
-                    TextInfo.Text = "ファイル作成中：" + m_FilePath + "\" + m_FileName + Num + ".bin"
+                    TextInfo.Text = "ファイル作成中：" + FileName
                     ' Repaints the status text before the blocking read and write.
                     Me.Update()
                     ' 指定サンプルデータを取り込む
@@ -175,7 +175,7 @@ Public Class eTest_Continuous_Sampling
                         ErrorHandler("AioGetAiSamplingData", RetCode)
                     End If
                     ' ファイルを保存する
-                    SaveDataToBinary(FileName, m_Channels, (NumSample / m_Channels), AiData)
+                    SaveDataToBinary(FileName, m_Channels, NumSample / m_Channels, AiData)
                     ' 次の番号に
                     FileNum += 1
                 End If
@@ -321,8 +321,7 @@ Public Class eTest_Continuous_Sampling
     ''' Data must hold at least Channels × Samples elements.
     ''' </summary>
     Private Sub SaveDataToBinary(ByVal FileName As String, ByVal Channels As Short, ByVal Samples As Integer, ByVal Data() As Integer)
-        Dim Size As Integer = 0
-        Dim BinData(4) As Byte
+        Dim Index As Integer = 0
         Dim FStream As New System.IO.FileStream(FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
         Try
 
@@ -333,11 +332,9 @@ Public Class eTest_Continuous_Sampling
             FStream.Write(BitConverter.GetBytes(Samples), 0, 4)
 
             ' サンプリングデータをファイルに書き込む
-            For Size = 0 To ((Channels * Samples) - 1)
+            For Index = 0 To ((Channels * Samples) - 1)
 
-                BinData = (BitConverter.GetBytes(Data(Size)))
-
-                FStream.Write(BinData, 0, 4)
+                FStream.Write(BitConverter.GetBytes(Data(Index)), 0, 4)
 
             Next
         Finally
