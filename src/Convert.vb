@@ -59,14 +59,14 @@ Public Class Convert
         ''---------------------------------------------------
         ''  変数宣言
         ''------------------------------
-        Dim ofd As New SaveFileDialog()
+        Dim sfd As New SaveFileDialog()
 
-        ofd.Filter = "CSVファイル(*.csv)| *.csv"
+        sfd.Filter = "CSVファイル(*.csv)| *.csv"
 
-        If (ofd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+        If (sfd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
 
             ''パス取得
-            m_CSVPath = ofd.FileName
+            m_CSVPath = sfd.FileName
 
             ''パスを表示
             Me.TextCSV.Text = m_CSVPath
@@ -84,7 +84,7 @@ Public Class Convert
         ''---------------------------------------------------
         ''  変数宣言
         ''------------------------------
-        Dim Line As Short
+        Dim Channels As Short
         Dim SampleNum As Integer
 
         Dim Data(4) As Byte
@@ -127,29 +127,29 @@ Public Class Convert
                 ''---------------------------------------------------
                 ''  データの検索
                 ''------------------------------
-                ''Lineの取得
+                ''チャネル数の取得
                 .Read(Data, 0, 2)
                 ' The header is an Int16 channel count followed by an Int32 sample count. Data(4)
                 ' has five bytes, which covers the larger 4-byte read.
-                Line = BitConverter.ToInt16(Data, 0)
+                Channels = BitConverter.ToInt16(Data, 0)
 
                 ''サンプル数の取得
                 .Read(Data, 0, 4)
                 SampleNum = BitConverter.ToInt32(Data, 0)
 
-                ReDim Data(Line * SampleNum * 4)
+                ReDim Data(Channels * SampleNum * 4)
 
-                Dim InData(Line * SampleNum * 4) As Integer
+                Dim InData(Channels * SampleNum * 4) As Integer
 
                 ''データを取得
-                .Read(Data, 0, Line * SampleNum * 4)
+                .Read(Data, 0, Channels * SampleNum * 4)
 
                 ''データを変換
-                For i As Integer = 0 To Line * SampleNum - 1
+                For i As Integer = 0 To Channels * SampleNum - 1
 
-                    ' The body after the header holds Line × SampleNum Int32 values in machine
+                    ' The body after the header holds Channels × SampleNum Int32 values in machine
                     ' byte order, sample by sample. Value i of sample j starts at byte
-                    ' (j*Line+i)*4. For example, with Line = 3, sample 2 channel 1 is value 7 at
+                    ' (j*Channels+i)*4. For example, with Channels = 3, sample 2 channel 1 is value 7 at
                     ' byte 28.
                     InData(i) = BitConverter.ToInt32(Data, i * 4)
 
@@ -192,16 +192,13 @@ Public Class Convert
 
                     End If
 
-                    For i As Int16 = 0 To Line - 1
-
-                        Dim StrOut As String
+                    For i As Int16 = 0 To Channels - 1
 
                         ''書き込み
-                        StrOut = (Format(InData(j * Line + i), "0000"))
-                        FileStreamCSV.Write(StrOut)
+                        FileStreamCSV.Write(Format(InData(j * Channels + i), "0000"))
 
                         ' No comma follows the last channel of a row.
-                        If i <> Line - 1 Then
+                        If i <> Channels - 1 Then
 
                             FileStreamCSV.Write(",")
 
