@@ -192,13 +192,13 @@ Public Class JobTests
 #End Region
 
 #Region "コンバート画面"
-    ' チャネル数 Line、サンプル数 SampleNum のバイナリファイルを書く（値は i 番目が i）
-    Private Function WriteBinary(ByVal Line As Short, ByVal SampleNum As Integer) As String
+    ' チャネル数 Channels、サンプル数 SampleNum のバイナリファイルを書く（値は i 番目が i）
+    Private Function WriteBinary(ByVal Channels As Short, ByVal SampleNum As Integer) As String
         Dim BinPath As String = Path.Combine(m_Dir, "in.bin")
         Using Writer As New BinaryWriter(File.Create(BinPath))
-            Writer.Write(Line)
+            Writer.Write(Channels)
             Writer.Write(SampleNum)
-            For i As Integer = 0 To Line * SampleNum - 1
+            For i As Integer = 0 To Channels * SampleNum - 1
                 Writer.Write(i)
             Next
         End Using
